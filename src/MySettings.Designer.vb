@@ -1,0 +1,33 @@
+Option Strict On
+Option Explicit On
+
+Imports System.Threading
+
+Friend NotInheritable Class MySettings
+    Inherits Global.System.Configuration.ApplicationSettingsBase
+
+    Private Shared m_Value As MySettings
+
+    Private Shared m_SyncObject As Object = New Object()
+
+    <DebuggerNonUserCode()> _
+    Public Sub New()
+    End Sub
+
+    <DebuggerNonUserCode()> _
+    Public Shared ReadOnly Property Value() As MySettings
+        Get
+            If m_Value Is Nothing Then
+                Monitor.Enter(m_SyncObject)
+                If m_Value Is Nothing Then
+                    Try
+                        m_Value = New MySettings()
+                    Finally
+                        Monitor.Exit(m_SyncObject)
+                    End Try
+                End If
+            End If
+            Return m_Value
+        End Get
+    End Property
+End Class
