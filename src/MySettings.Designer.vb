@@ -19,13 +19,13 @@ Friend NotInheritable Class MySettings
         Get
             If m_Value Is Nothing Then
                 Monitor.Enter(m_SyncObject)
-                If m_Value Is Nothing Then
-                    Try
+                Try
+                    If m_Value Is Nothing Then
                         m_Value = New MySettings()
-                    Finally
-                        Monitor.Exit(m_SyncObject)
-                    End Try
-                End If
+                    End If
+                Finally
+                    Monitor.Exit(m_SyncObject)
+                End Try
             End If
             Return m_Value
         End Get
