@@ -10,10 +10,10 @@ Partial Public NotInheritable Class RootProCADApplication
     End Sub
 
     Public Sub Macro()
-        Dim formm As New Form1(Me.Application)
+        Dim form As New Form1(Me.Application)
         ' The dialog is modal, so disposal waits until the form closes.
-        formm.ShowDialog()
-        formm.Dispose()
+        form.ShowDialog()
+        form.Dispose()
     End Sub
 
     Private Sub RootProCADApplication_Shutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyClass.Shutdown
