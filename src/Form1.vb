@@ -43,7 +43,7 @@ Partial Public Class Form1
             SaveAnimationPartsFile(rpcdFilePath)
         End If
 
-        Dim doc As Document = app.Documents.Open(rpcdFilePath)
+        app.Documents.Open(rpcdFilePath)
     End Sub
 
     Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
@@ -63,14 +63,12 @@ Partial Public Class Form1
         ' The resource name is the assembly name followed by ".animationparts.rpcd", so renaming
         ' either changes it.
         Dim stream As Stream = asm.GetManifestResourceStream(asm.GetName().Name & ".animationparts.rpcd")
-        Dim br As New BinaryReader(stream)
         Dim fs As New FileStream(saveFilePath, FileMode.Create)
         Dim bw As New BinaryWriter(fs)
         Dim b As Byte() = New Byte(CInt(stream.Length) - 1) {}
         stream.Read(b, 0, b.Length)
         bw.Write(b)
         stream.Close()
-        br.Close()
         bw.Close()
         fs.Close()
     End Sub
