@@ -163,7 +163,7 @@ Partial Public Class Form1
                 Dim point As Point2d = app.Geometry.CreatePoint(880.0, 450.0)
                 countdownTextShape = drawing.Shapes.AddText("3", point, 0.0)
             Else
-                Dim ct As Integer = 4 - currentAnimationIndex
+                Dim ct As Integer = countdownSecond - currentAnimationIndex
                 countdownTextShape.Text = ct.ToString
             End If
         Else
