@@ -198,8 +198,8 @@ Partial Public Class Form1
                     layerTable.CurrentLayer = earthLayer
                 End If
                 ' 24 steps of 15 degrees make one full orbit, and tick 17 is step 0.
-                Dim degree As Integer = (currentAnimationIndex - (risingSecond + 1)) Mod 24
-                Dim radian As Double = Math.PI * 15.0 / 180.0 * degree
+                Dim orbitStep As Integer = (currentAnimationIndex - (risingSecond + 1)) Mod 24
+                Dim radian As Double = Math.PI * 15.0 / 180.0 * orbitStep
                 ' Circle of radius 800 about (1700, 1700): step 0 lies at (900, 1700), step 6 at
                 ' (1700, 2500).
                 Dim x As Double = 1700.0 - 800.0 * Math.Cos(radian)
@@ -210,7 +210,7 @@ Partial Public Class Form1
                 rocketComponentShape(index1).Point = p2d
                 ' The angle falls by 15 each step, matching the 15-degree step along the circle;
                 ' step 6 gives 270.
-                rocketComponentShape(index1).Angle = 360.0 - 15.0 * degree
+                rocketComponentShape(index1).Angle = 360.0 - 15.0 * orbitStep
             End If
         End If
     End Sub
