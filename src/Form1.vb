@@ -119,7 +119,7 @@ Partial Public Class Form1
             End If
         Next
 
-        'Get MasterDrawebleComponent
+        'Get MasterDrawComponent
         Dim components As MasterDrawComponentCollection
         components = doc.MasterDrawComponents
         Dim componentArray(1) As MasterDrawComponent
